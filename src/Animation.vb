@@ -67,6 +67,27 @@ Public Class Animation
         currentFrame = 0
     End Sub
 
+    ''' <summary>
+    ''' Past frameTime the next frame is shown while Looping, wrapping to 0 at frameCount. The frame
+    ''' lands centred on Position.
+    ''' </summary>
+    Public Sub Update(ByVal gameTime As GameTime)
+        elapsedTime += CInt(gameTime.ElapsedGameTime.TotalMilliseconds)
+        If elapsedTime > frameTime Then
+            If Looping Then
+                currentFrame += 1
+            End If
+            elapsedTime = 0
+        End If
+        ' frameCount changes when the sheep turns, so the wrap is checked on every update.
+        If currentFrame >= frameCount Then
+            currentFrame = 0
+        End If
+
+        sourceRect = New Rectangle(currentFrame * FrameWidth, 0, FrameWidth, FrameHeight)
+        destinationRect = New Rectangle(CInt(Position.X - FrameWidth / 2), CInt(Position.Y - FrameHeight / 2), FrameWidth, FrameHeight)
+    End Sub
+
     Sub Draw(ByVal spriteBatch As SpriteBatch)
         spriteBatch.Draw(Texture, destinationRect, sourceRect, color)
 

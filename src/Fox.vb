@@ -9,10 +9,15 @@ Partial Public Class Fox
     Private moRandomGenerator As New Random
     Property MaxSpeed As Integer
     Private mvPosition As Vector2
-    Public ReadOnly Property Position As Vector2
+    Public Property Position As Vector2
         Get
             Return mvPosition
         End Get
+        Set(value As Vector2)
+            ' The animation draws where its owner stands.
+            mvPosition = value
+            Animation.Position = value
+        End Set
     End Property
 
     Property Richting As Richting

@@ -25,7 +25,7 @@ Public Class Game
     ' ---------------------------------------------------------- Declaraties ----------------------------------------------
 
     'DisplayOrientation: Alleen weergeven als het telefoon vel verticaal wordt weergeven.
-    'IsFullScreen: Alleen in full screen.
+    'IsFullScreen: Het scherm van de telefoon is 480x800; op een desktop is dat een venster van 480x800.
     'PreferedBackBufferWidth/Height: Op resolutie 480x800.
 
     Public WithEvents graphics As GraphicsDeviceManager
@@ -117,12 +117,57 @@ Public Class Game
         End If
 
         Window.AllowUserResizing = False
-        graphics.IsFullScreen = True
+        graphics.IsFullScreen = False
         ' Every hard-coded coordinate in this class assumes a portrait 480x800 back buffer.
         graphics.SupportedOrientations = DisplayOrientation.Portrait
         graphics.PreferredBackBufferHeight = 800
         graphics.PreferredBackBufferWidth = 480
 
+    End Sub
+
+    ''' <summary>
+    ''' Creates what LoadContent, Update and Draw use. The graphics device already exists here;
+    ''' MyBase.Initialize calls LoadContent.
+    ''' </summary>
+    Protected Overrides Sub Initialize()
+        moRandomGenerator = New Random
+
+        ' Het speelveld: onder de banner van 80 px, boven de HUD (y 710) en de pijlen (y 730).
+        mrRuimte = New Rectangle(0, 80, 480, 620)
+        Fox.ruimte = mrRuimte
+
+        moSpawnObject = New SpawnEnemiesStats(TimeSpan.FromSeconds(1.5), TimeSpan.FromSeconds(5.5), TimeSpan.FromSeconds(14))
+        moEnemies = New List(Of Fox)
+        moSchaap = New Sheep
+
+        moHighscores = Highscore.GetAllHighScores()
+        moMenu = New Menu
+        moMenu.Content = Content
+        moMenu.Highscores = moHighscores
+        moMenu.LoadContent()
+        ' Het spel opent op het menu.
+        moMenu.Active = True
+
+        ' Advertisement
+        AdGameComponent.Initialize(Me, ApplicationId)
+        moAdGraphic = AdGameComponent.Current.CreateAd(AdUnitId, moMenu.AdRectangle)
+        AddHandler moAdGraphic.AdRefreshed, AddressOf moAdGraphic_AdRefreshed
+        AddHandler moAdGraphic.ErrorOccurred, AddressOf moAdGraphic_ErrorOccurred
+        adDuplex = New Global.AdDuplex.Xna.AdManager(Me, ApplicationId)
+
+        ' Lettertypes
+        mfHighTower = Content.Load(Of SpriteFont)("Fonts\HighTower")
+        mfHighTowerBig = Content.Load(Of SpriteFont)("Fonts\HighTowerBig")
+        mfHighTowerMedium = Content.Load(Of SpriteFont)("Fonts\HighTowerMedium")
+        mfSegoe = Content.Load(Of SpriteFont)("Fonts\Segoe")
+
+        ' De pijlen: vier kolommen van 120 px onder y 730, zie ControleerInput.
+        moLeft = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-left"), New Rectangle(0, 730, 120, 70))
+        moUp = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-up"), New Rectangle(120, 730, 120, 70))
+        modown = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-down"), New Rectangle(240, 730, 120, 70))
+        moRight = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-right"), New Rectangle(360, 730, 120, 70))
+
+        MyBase.Initialize()
     End Sub
 
     ' ---------------------------------------------------------- Opbouw ----------------------------------------------
@@ -153,7 +198,7 @@ Public Class Game
         mtOranjeVerticaal = Me.Content.Load(Of Texture2D)("Sprites\oranje-verticaal")
 
         mtExit = Me.Content.Load(Of Texture2D)("Overige\exit")
-        mtResume = Me.Content.Load(Of Texture2D)("overige\resume")
+        mtResume = Me.Content.Load(Of Texture2D)("Overige\resume")
 
         ' One easy fox is placed at load, so the field is not empty at the start.
         PlaatsVijand(Type.EASY, 2)

@@ -3,10 +3,15 @@ Imports Microsoft.Xna.Framework.Graphics
 
 Partial Class Kool
     Private mvPosition As Vector2
-    Public ReadOnly Property Position As Vector2
+    Public Property Position As Vector2
         Get
             Return mvPosition
         End Get
+        Set(value As Vector2)
+            ' The animation draws where its owner stands.
+            mvPosition = value
+            Animation.Position = value
+        End Set
     End Property
     Property Active As Boolean
     Private msSecondes As TimeSpan
@@ -37,6 +42,18 @@ Partial Class Kool
     'Textuur properties
     Property Rechthoek As Rectangle
     Property Animation As Animation
+
+    ''' <summary>
+    ''' Frames are square and as high as the texture, as for Fox. The countdown starts at 10 seconds,
+    ''' worth 10 points.
+    ''' </summary>
+    Public Sub New(ByVal position As Vector2, ByVal texture As Texture2D)
+        Animation = New Animation
+        Animation.Initialize(texture, position, texture.Height, texture.Height, texture.Width / texture.Height, 42, Color.White, True)
+        Me.Position = position
+        msSecondes = TimeSpan.FromSeconds(10)
+        Points = 10
+    End Sub
 
     'Methods 
     Public Sub Draw(ByVal spriteBatch As SpriteBatch)

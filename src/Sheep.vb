@@ -29,10 +29,15 @@ Partial Public Class Sheep
     End Property
 
 
-    Public ReadOnly Property Position As Vector2
+    Public Property Position As Vector2
         Get
             Return mvPosition
         End Get
+        Set(value As Vector2)
+            ' The animation draws where its owner stands.
+            mvPosition = value
+            Animation.Position = value
+        End Set
     End Property
 
     'life
