@@ -99,7 +99,7 @@ Public Structure Highscore
         If oIsolatedStorage.FileExists(HIGHSCORE_FILENAME) Then
             Try
                 Dim writer As New StreamWriter(New IsolatedStorageFileStream(HIGHSCORE_FILENAME,
-                                                                             FileMode.OpenOrCreate,
+                                                                             FileMode.Create,
                                                                              FileAccess.Write,
                                                                              oIsolatedStorage))
                 'overwrite alle highscores
