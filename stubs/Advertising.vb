@@ -6,12 +6,6 @@ Imports Microsoft.Xna.Framework
 Namespace Global.Microsoft.Advertising
     Public Class AdErrorEventArgs
         Inherits EventArgs
-
-        Public ReadOnly Property [Error] As Exception
-
-        Public Sub New(ByVal fout As Exception)
-            _Error = fout
-        End Sub
     End Class
 End Namespace
 
@@ -26,7 +20,7 @@ Namespace Global.Microsoft.Advertising.Mobile.Xna
         End Sub
 
         Public Function CreateAd(ByVal adUnitId As String, ByVal displayRectangle As Rectangle) As DrawableAd
-            Dim ad As New DrawableAd(adUnitId) With {.DisplayRectangle = displayRectangle}
+            Dim ad As New DrawableAd With {.DisplayRectangle = displayRectangle}
             moAds.Add(ad)
             Return ad
         End Function
@@ -47,18 +41,13 @@ Namespace Global.Microsoft.Advertising.Mobile.Xna
         Public Event AdRefreshed As EventHandler
         Public Event ErrorOccurred As EventHandler(Of Global.Microsoft.Advertising.AdErrorEventArgs)
 
-        Private ReadOnly msAdUnitId As String
         Private mbGemeld As Boolean
-
-        Friend Sub New(ByVal adUnitId As String)
-            msAdUnitId = adUnitId
-        End Sub
 
         ' No ad server answers: the first update reports that once.
         Friend Sub Update()
             If mbGemeld Then Return
             mbGemeld = True
-            RaiseEvent ErrorOccurred(Me, New Global.Microsoft.Advertising.AdErrorEventArgs(New Exception("No ad server for ad unit " & msAdUnitId)))
+            RaiseEvent ErrorOccurred(Me, New Global.Microsoft.Advertising.AdErrorEventArgs)
         End Sub
     End Class
 End Namespace

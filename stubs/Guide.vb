@@ -14,9 +14,7 @@ Namespace Global.Microsoft.Xna.Framework.GamerServices
             Console.WriteLine(title)
             Console.WriteLine(description)
             ' ReadLine gives Nothing at the end of input.
-            Dim result As IAsyncResult = Task.FromResult(Console.ReadLine())
-            If callback IsNot Nothing Then callback(result)
-            Return result
+            Return Task.FromResult(Console.ReadLine())
         End Function
 
         Public Shared Function EndShowKeyboardInput(ByVal result As IAsyncResult) As String
@@ -26,9 +24,7 @@ Namespace Global.Microsoft.Xna.Framework.GamerServices
         Public Shared Function BeginShowMessageBox(ByVal title As String, ByVal text As String, ByVal buttons As IEnumerable(Of String), ByVal focusButton As Integer, ByVal icon As MessageBoxIcon, ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult
             Console.WriteLine(title)
             Console.WriteLine(text)
-            Dim result As IAsyncResult = Task.CompletedTask
-            If callback IsNot Nothing Then callback(result)
-            Return result
+            Return Task.CompletedTask
         End Function
     End Class
 End Namespace
