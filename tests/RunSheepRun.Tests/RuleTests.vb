@@ -148,12 +148,9 @@ Public Class GameRules
     Public Sub AFoxTakesOneLifePerHitAndNoneWhileInvulnerable()
         Using oGame = Spel.Start()
             Dim oSchaap As Sheep = Veld(oGame, "moSchaap")
-            Dim vossen As List(Of Fox) = Veld(oGame, "moEnemies")
             oSchaap.Update(New GameTime())
             For i As Integer = 1 To 2
-                oGame.PlaatsVijand(RunSheepRun.Type.EASY, 2)
-                vossen(vossen.Count - 1).Position = oSchaap.Position
-                vossen(vossen.Count - 1).Animation.Update(New GameTime())
+                VosOpSchaap(oGame).Animation.Update(New GameTime())
             Next
             Roep(oGame, "ControleerHitTestWolven", New GameTime())
             Assert.Equal(2, oSchaap.Life)

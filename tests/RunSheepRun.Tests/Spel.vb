@@ -95,12 +95,13 @@ Module Spel
         oGame.RunOneFrame()
     End Sub
 
-    ''' <summary>Puts a fox of the game on the sheep.</summary>
-    Sub VosOpSchaap(ByVal oGame As RunSheepRun.Game)
+    ''' <summary>Puts a new fox of the game on the sheep and returns it.</summary>
+    Function VosOpSchaap(ByVal oGame As RunSheepRun.Game) As RunSheepRun.Fox
         oGame.PlaatsVijand(RunSheepRun.Type.EASY, 2)
-        Dim vossen = Veld(oGame, "moEnemies")
-        vossen(vossen.Count - 1).Position = Veld(oGame, "moSchaap").Position
-    End Sub
+        Dim vossen As List(Of RunSheepRun.Fox) = Veld(oGame, "moEnemies")
+        vossen.Last.Position = Veld(oGame, "moSchaap").Position
+        Return vossen.Last
+    End Function
 
     ''' <summary>A first run: no saved highscores.</summary>
     Sub WisHighscores()
