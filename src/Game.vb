@@ -265,8 +265,8 @@ Public Class Game
             ControleerHitTestSchaapKool(gameTime)
             ControleerHitTestWolven(gameTime)
 
-            UpdateLevelStats()
             UpdateEnemiesMovement(gameTime) ' => Tevens Verwijderen invoegen
+            UpdateLevelStats()
             UpdateEnemiesSpawn(gameTime)
         End If
 

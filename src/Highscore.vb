@@ -26,7 +26,7 @@ Public Structure Highscore
     ''' <summary>
     ''' Returning Nothing from a structure gives a default entry with Score 0 and Name Nothing,
     ''' which still takes a place in the table. Only the first two fields are read, so a ';' in a
-    ''' name shifts the score. A non-numeric score makes CInt throw.
+    ''' name shifts the score. A non-numeric score reads as 0.
     ''' </summary>
     Public Shared Function ConvertStringToHighscore(ByVal s As String) As Highscore
         If s.Contains(";") = False Then
@@ -35,7 +35,9 @@ Public Structure Highscore
 
         'delen opsplitsen
         Dim delen As String() = s.Split(New Char() {";"})
-        Dim highscore As New Highscore(CInt(delen(1)), delen(0))
+        Dim score As Integer
+        Integer.TryParse(delen(1), score)
+        Dim highscore As New Highscore(score, delen(0))
 
         Return highscore
     End Function
@@ -55,11 +57,11 @@ Public Structure Highscore
             'controleer of file bestaat
             If oIsolatedStorage.FileExists(HIGHSCORE_FILENAME) Then
                 'open file
-                Dim fileStream As IsolatedStorageFileStream = oIsolatedStorage.OpenFile(HIGHSCORE_FILENAME,
-                                                                                        FileMode.Open,
-                                                                                        FileAccess.Read)
+                Using fileStream As IsolatedStorageFileStream = oIsolatedStorage.OpenFile(HIGHSCORE_FILENAME,
+                                                                                          FileMode.Open,
+                                                                                          FileAccess.Read)
                 'initialiseer lijn inlezing
-                Dim oStreamReader As New StreamReader(fileStream)
+                Using oStreamReader As New StreamReader(fileStream)
                 Dim sFileLijn As String = oStreamReader.ReadLine
                 Dim k As Integer = 0
 
@@ -74,8 +76,8 @@ Public Structure Highscore
                 End While
                 toReturn.Sort()
                 'sluiten
-                oStreamReader.Close()
-                fileStream.Close()
+                End Using
+                End Using
             Else
                 CreatDummyHighscores()
                 toReturn = GetAllHighScores()

@@ -125,6 +125,12 @@ Public Class JobTests
             Assert.Equal(2, oSchaap.Level)
             Assert.NotSame(oKool, Veld(oGame, "moKool"))
             Assert.Equal(TimeSpan.FromSeconds(2), Veld(oGame, "moSpawnObject").EasySpawnTime)
+            ' A fox that has left the field leaves the level's spawn intervals as they are.
+            oGame.PlaatsVijand(RunSheepRun.Type.EASY, 2)
+            Dim vossen As List(Of RunSheepRun.Fox) = Veld(oGame, "moEnemies")
+            vossen.Last.Position = New Vector2(-200, 300)
+            Frames(oGame, 2)
+            Assert.Equal(TimeSpan.FromSeconds(2), Veld(oGame, "moSpawnObject").EasySpawnTime)
         End Using
     End Sub
 

@@ -23,17 +23,17 @@ Public Class HighscoreRules
     End Sub
 
     <Fact>
-    Public Sub ALineWithoutASemicolonStillTakesAPlace()
+    Public Sub ALineWithoutASemicolonOrANumberStillTakesAPlace()
         Using writer As New StreamWriter(IsolatedStorageFile.GetUserStoreForApplication().CreateFile(Highscore.HIGHSCORE_FILENAME))
             writer.WriteLine("geen puntkomma")
-            For score As Integer = 1 To 9
+            writer.WriteLine("Geen getal;tien")
+            For score As Integer = 2 To 9
                 writer.WriteLine("N;" & score)
             Next
         End Using
         Dim gelezen = Highscore.GetAllHighScores()
-        Assert.Equal(10, gelezen.Count)
-        Assert.Equal(0, gelezen(9).Score)
-        Assert.Null(gelezen(9).Name)
+        Assert.Equal({9, 8, 7, 6, 5, 4, 3, 2, 0, 0}, gelezen.Select(Function(h) h.Score))
+        Assert.Equal({Nothing, "Geen getal"}, gelezen.Skip(8).Select(Function(h) h.Name).OrderBy(Function(n) n))
     End Sub
 End Class
 
