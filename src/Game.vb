@@ -47,7 +47,7 @@ Public Class Game
 
     'Texures van de bewegingspijlen
     Dim moUp As Arrow
-    Dim modown As Arrow
+    Dim moDown As Arrow
     Dim moLeft As Arrow
     Dim moRight As Arrow
 
@@ -94,7 +94,7 @@ Public Class Game
 
     ' Controleert of de game gepauzeerd of niet is.
     Dim mbPauze As Boolean = False
-    Dim mbGameOVer As Boolean = False
+    Dim mbGameOver As Boolean = False
     Dim mbHighscore As Boolean = False
     Public mbDuplex As Boolean = False
     ' Highscore List
@@ -164,7 +164,7 @@ Public Class Game
         ' De pijlen: vier kolommen van 120 px onder y 730, zie ControleerInput.
         moLeft = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-left"), New Rectangle(0, 730, 120, 70))
         moUp = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-up"), New Rectangle(120, 730, 120, 70))
-        modown = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-down"), New Rectangle(240, 730, 120, 70))
+        moDown = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-down"), New Rectangle(240, 730, 120, 70))
         moRight = New Arrow(Content.Load(Of Texture2D)("Sprites\arrow-right"), New Rectangle(360, 730, 120, 70))
 
         MyBase.Initialize()
@@ -231,11 +231,11 @@ Public Class Game
         If GamePad.GetState(PlayerIndex.One).Buttons.Back = ButtonState.Pressed Then
             ' Back is also handled in ControleerInput, which runs first. The sleep only applies
             ' when the game is already paused or over.
-            If mbGameOVer Or mbPauze Then Thread.Sleep(200)
+            If mbGameOver Or mbPauze Then Thread.Sleep(200)
             mbPauze = True
         End If
 
-        If mbGameOVer Then
+        If mbGameOver Then
             CheckForHighScore()
         End If
 
@@ -258,7 +258,7 @@ Public Class Game
         End If
 
         ' Elke deel van de game die enkel gaat worden uitgevoerd wanneer het spel niet gepauzeerd of gestopt is.
-        If Not (mbPauze Or mbGameOVer) Then
+        If Not (mbPauze Or mbGameOver) Then
             moKool.Update(gameTime)
             moSchaap.Update(gameTime) ' => Move + InvulnerableTime
             ControleerSchaapInRuimte()
@@ -289,7 +289,7 @@ Public Class Game
 
         ' Alleen wanneer het speelveld niet verborgen wordt door de pauze state kunnen de pijlen aangeduid worden en getekend. Zie ControleerInput functie
         ' Deze pijlen representeren de touchCollectie en indiceert aan waar men effectief op geklikt heeft. Functie zie CotroleerInput & PijlenTekenen
-        If Not (mbPauze Or mbGameOVer) Then
+        If Not (mbPauze Or mbGameOver) Then
             pijlenTekenen(spriteBatch)
         End If
 
@@ -321,7 +321,7 @@ Public Class Game
 
         ' Game over state => Draw the game over state (back button overriden)
 
-        If mbGameOVer Then
+        If mbGameOver Then
             spriteBatch.Draw(mtEmptyTextures, Vector2.Zero, Color.White)
             spriteBatch.Draw(mtExit, New Rectangle(160, 620, 160, 60), Color.White)
             spriteBatch.DrawString(mfHighTowerBig, "Game Over", New Vector2(70, 215), Color.White)
@@ -354,19 +354,19 @@ Public Class Game
             moMenu.CheckInputPlayer()
         End If
 
-        Dim tcColleciton = TouchPanel.GetState
+        Dim tcCollection = TouchPanel.GetState
 
         ' Reset van de velden voor erin te kunnen zetten 
         moLeft.Active = False
         moUp.Active = False
         moRight.Active = False
-        modown.Active = False
+        moDown.Active = False
 
         moSchaap.SetDirectionsFalse()
 
         ' Wanneer de game op pauze staat of gedaan is, wordt er gecheckt voor de 'resume' of 'exit' button.
-        If mbPauze Or mbGameOVer Then
-            For Each z As TouchLocation In tcColleciton
+        If mbPauze Or mbGameOver Then
+            For Each z As TouchLocation In tcCollection
                 ' These ranges match the Resume and Exit rectangles drawn in Draw. Keep them in
                 ' step if either moves.
                 If z.Position.X > 160 And z.Position.X < 320 Then
@@ -392,7 +392,7 @@ Public Class Game
             Next
             ' Back while paused or after game over returns to the menu and rebuilds the game
             ' state. The short sleep keeps the same press from being read again.
-            If GamePad.GetState(PlayerIndex.One).Buttons.Back = ButtonState.Pressed And (mbPauze Or mbGameOVer) Then
+            If GamePad.GetState(PlayerIndex.One).Buttons.Back = ButtonState.Pressed And (mbPauze Or mbGameOver) Then
                 Thread.Sleep(100)
                 moMenu.Active = True
                 ResetGame()
@@ -401,8 +401,8 @@ Public Class Game
 
         'Tijdens de normale spel state kunnen atomatisch meerdere touches worden aangeregistreerd. In dergelijke gevallen wordt de hoek van de gedeclareerde 
         'Arrows als richting gebruikt.
-        If tcColleciton.Count = 1 Then
-            Dim tlPosition As Vector2 = tcColleciton(0).Position
+        If tcCollection.Count = 1 Then
+            Dim tlPosition As Vector2 = tcCollection(0).Position
             ' The arrow bar is the strip below y 730, split into four 120 px columns: left 0-120,
             ' up 120-240, down 240-360, right 360-480. The bounds are exclusive, so a touch
             ' exactly at x 120, 240 or 360 hits no arrow.
@@ -429,7 +429,7 @@ Public Class Game
                 End If
 
                 If tlPosition.X > 240 And tlPosition.X < 360 Then
-                    modown.Active = True
+                    moDown.Active = True
                     moSchaap.Down = True
                     moSchaap.Animation.Texture = mtSchaapDown
                 End If
@@ -576,7 +576,7 @@ Public Class Game
 
         ' Life only ever drops by one per hit, so game over triggers at exactly 0.
         If moSchaap.Life = 0 Then
-            mbGameOVer = True
+            mbGameOver = True
         End If
     End Sub
 
@@ -584,7 +584,7 @@ Public Class Game
 
     Private Sub pijlenTekenen(spriteBatch As SpriteBatch)
         ' The pressed arrow is drawn white and the others are tinted black.
-        spriteBatch.Draw(modown.Texture, modown.Rect, If(modown.Active, Color.White, Color.Black))
+        spriteBatch.Draw(moDown.Texture, moDown.Rect, If(moDown.Active, Color.White, Color.Black))
         spriteBatch.Draw(moUp.Texture, moUp.Rect, If(moUp.Active, Color.White, Color.Black))
         spriteBatch.Draw(moRight.Texture, moRight.Rect, If(moRight.Active, Color.White, Color.Black))
         spriteBatch.Draw(moLeft.Texture, moLeft.Rect, If(moLeft.Active, Color.White, Color.Black))
@@ -599,7 +599,7 @@ Public Class Game
         Me.moEnemies = New List(Of Fox)
 
         ' Basis GameStates terug instellen '
-        mbGameOVer = False
+        mbGameOver = False
         mbPauze = False
         mbHighscore = False
 

@@ -22,7 +22,7 @@ Public Class JobTests
                     End If
                 Next
             Next
-            For Each naam In {"moLeft", "moUp", "modown", "moRight"}
+            For Each naam In {"moLeft", "moUp", "moDown", "moRight"}
                 Assert.NotNull(Veld(oGame, naam).Texture)
             Next
         End Using
@@ -165,7 +165,7 @@ Public Class JobTests
                 Veld(oGame, "moSchaap").Life = 1
                 VosOpSchaap(oGame)
                 Frames(oGame, 2)
-                Assert.True(Veld(oGame, "mbGameOVer"))
+                Assert.True(Veld(oGame, "mbGameOver"))
                 Verlaat(oGame, bBack)
                 Assert.True(oMenu.Active)
             Next
