@@ -612,7 +612,7 @@ Public Class Game
     Private Sub CheckForHighScore()
         ' Only a score strictly above the compared entry counts. An equal score does not set
         ' mbHighscore.
-        If (Highscore.GetLaatgsteHighScore(moHighscores).Score < moSchaap.Score) Then
+        If (Highscore.GetLaatsteHighScore(moHighscores).Score < moSchaap.Score) Then
             mbHighscore = True
         End If
     End Sub

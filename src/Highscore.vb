@@ -79,7 +79,7 @@ Public Structure Highscore
                 End Using
                 End Using
             Else
-                CreatDummyHighscores()
+                CreateDummyHighscores()
                 toReturn = GetAllHighScores()
             End If
         Catch ex As Exception
@@ -117,7 +117,7 @@ Public Structure Highscore
         Else
 
             'maak enkele highscores aan, en probeer opnieuw
-            CreatDummyHighscores()
+            CreateDummyHighscores()
             SchrijfAlleHighscoresWeg(lijst)
         End If
     End Sub
@@ -144,7 +144,7 @@ Public Structure Highscore
     ''' <summary>
     ''' Sorts the caller's list in place, so Last is the lowest score. An empty list throws.
     ''' </summary>
-    Public Shared Function GetLaatgsteHighScore(ByVal lijst As List(Of Highscore)) As Highscore
+    Public Shared Function GetLaatsteHighScore(ByVal lijst As List(Of Highscore)) As Highscore
         lijst.Sort()
         Return lijst.Last
     End Function
@@ -153,7 +153,7 @@ Public Structure Highscore
     ''' FileMode.Create truncates an existing file, so this wipes saved scores. It writes exactly
     ''' ten entries, enough for SchiftLijst.
     ''' </summary>
-    Public Shared Sub CreatDummyHighscores()
+    Public Shared Sub CreateDummyHighscores()
         Try
             'initialiseer isolated storage
             Dim oIsolatedStorage As IsolatedStorageFile
