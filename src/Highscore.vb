@@ -37,9 +37,7 @@ Public Structure Highscore
         Dim delen As String() = s.Split(New Char() {";"})
         Dim score As Integer
         Integer.TryParse(delen(1), score)
-        Dim highscore As New Highscore(score, delen(0))
-
-        Return highscore
+        Return New Highscore(score, delen(0))
     End Function
 
     ''' <summary>
@@ -63,14 +61,11 @@ Public Structure Highscore
                 'initialiseer lijn inlezing
                 Using oStreamReader As New StreamReader(fileStream)
                 Dim sFileLijn As String = oStreamReader.ReadLine
-                Dim k As Integer = 0
 
                 'overloop alle lijnen
                 While sFileLijn IsNot Nothing
 
-                    k += 1
-                    Dim highscore As Highscore = ConvertStringToHighscore(sFileLijn)
-                    toReturn.Add(highscore)
+                    toReturn.Add(ConvertStringToHighscore(sFileLijn))
                     'ga naar volgende lijn
                     sFileLijn = oStreamReader.ReadLine
                 End While
