@@ -28,15 +28,15 @@ Partial Public Class Fox
     Property SpriteHeight As Integer
 
     ''' <summary>
-    ''' position picks the spawn edge: 0 left, 1 right, 2 top, 3 bottom. Any other value leaves the
+    ''' richting picks the spawn edge: 0 left, 1 right, 2 top, 3 bottom. Any other value leaves the
     ''' position at (0, 0). The same number is stored as Richting, so the two must line up.
     ''' </summary>
-    Public Sub New(ByVal position As Integer, ByVal texture As Texture2D, ByVal maxSpeed As Integer, ByVal type As Type, ByVal spriteEffect As SpriteEffects)
+    Public Sub New(ByVal richting As Integer, ByVal texture As Texture2D, ByVal maxSpeed As Integer, ByVal type As Type, ByVal spriteEffect As SpriteEffects)
         ' Must be set before the spawn helpers run, because they use it to place the fox.
         SpriteHeight = texture.Height
         Me.SpriteEffect = spriteEffect
 
-        Select Case position
+        Select Case richting
             Case 0
                 Me.Position = Links()
             Case 1
@@ -51,7 +51,7 @@ Partial Public Class Fox
         ' Frames are square, as wide as the texture is high, so a 420x70 strip gives 6 frames,
         ' shown 42 ms each and looping.
         Animation.Initialize(texture, Me.Position, texture.Height, texture.Height, texture.Width / texture.Height, 42, Color.White, True)
-        Me.Richting = position
+        Me.Richting = richting
         Me.MaxSpeed = maxSpeed
         Me.Type = type
     End Sub
@@ -75,14 +75,14 @@ Partial Public Class Fox
     End Function
     Private Function Boven() As Vector2
         Dim toReturn As New Vector2
-        toReturn.X = moRandomGenerator.Next(ruimte.X, ruimte.X + ruimte.Width - _SpriteHeight)
-        toReturn.Y = CInt(ruimte.Y - _SpriteHeight / 2)
+        toReturn.X = moRandomGenerator.Next(ruimte.X, ruimte.X + ruimte.Width - SpriteHeight)
+        toReturn.Y = CInt(ruimte.Y - SpriteHeight / 2)
         Return toReturn
     End Function
     Private Function Onder() As Vector2
         Dim toReturn As New Vector2
-        toReturn.X = moRandomGenerator.Next(ruimte.X, ruimte.X + ruimte.Width - _SpriteHeight)
-        toReturn.Y = CInt(ruimte.Y + ruimte.Height + _SpriteHeight / 2)
+        toReturn.X = moRandomGenerator.Next(ruimte.X, ruimte.X + ruimte.Width - SpriteHeight)
+        toReturn.Y = CInt(ruimte.Y + ruimte.Height + SpriteHeight / 2)
         Return toReturn
     End Function
 
@@ -95,13 +95,13 @@ Partial Public Class Fox
         Dim position As Vector2 = Me.Position
         Select Case Richting
             Case Richting.LINKS
-                position.X += _MaxSpeed
+                position.X += MaxSpeed
             Case Richting.RECHTS
-                position.X -= _MaxSpeed
+                position.X -= MaxSpeed
             Case Richting.BOVEN
-                position.Y += _MaxSpeed
+                position.Y += MaxSpeed
             Case Richting.ONDER
-                position.Y -= _MaxSpeed
+                position.Y -= MaxSpeed
 
         End Select
         Me.Position = position
